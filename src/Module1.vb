@@ -10,9 +10,9 @@ Module Module1
         Dim fname As String = ""
         Try
             path = path.Trim
-            ' With no backslash, LastIndexOf gives -1, so the whole trimmed path is returned. A
-            ' Nothing path throws and yields "".
-            fname = path.Substring(path.LastIndexOf("\") + 1)
+            ' The name starts after the last "\" or "/". With neither, LastIndexOfAny gives -1, so
+            ' the whole trimmed path is returned. A Nothing path throws and yields "".
+            fname = path.Substring(path.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
         Catch ex As Exception
             fname = ""
         End Try
@@ -31,6 +31,7 @@ Module Module1
         Return fname
     End Function
 
+    <System.Runtime.CompilerServices.Extension()> _
     Function ToDataTable(Of T)(ByVal data As IList(Of T), ByVal tableName As String) As DataTable
         Dim props As System.ComponentModel.PropertyDescriptorCollection =
         System.ComponentModel.TypeDescriptor.GetProperties(GetType(T))

@@ -173,7 +173,7 @@ Public Class frmMain
                     d = New clsDevice
                     ' A node without a Device attribute throws here. The catch below then leaves
                     ' only the devices read before it.
-                    d.Name = n.Attributes.Item("Device").Value
+                    d.Name = n.Attributes.ItemOf("Device").Value
                     ' InnerXml keeps markup, so an escaped & in the URL is read as &amp;.
                     d.URL = n.InnerXml
                     ' Both sides are upper-cased file names, which makes the match ignore case.
