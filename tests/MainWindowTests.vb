@@ -1,0 +1,104 @@
+<Collection("Program folder")>
+Public Class MainWindowTests
+    Implements IDisposable
+
+    Private main As frmMain
+
+    Public Sub New()
+        Reset()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If main IsNot Nothing AndAlso Not main.IsDisposed Then main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StartLoadsListsMarksFilesAndRestoresSettings()
+        File.WriteAllText(Path.Combine(Folder("PIC"), "39582b.pdf"), "%PDF-")
+        main = OpenMain()
+        Assert.True(main.rbPIC.Checked)
+        Assert.Equal({"Available", "Name", "URL"}, main.dgv.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
+        Assert.Equal({"P16F84A", "P16F877A", "P18F4550"}, Names(main))
+        Assert.Equal({False, True, False}, Names(main, "Available"))
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "config.bin")))
+        main.rbAVR.Checked = True
+        main.chkShowDownloaded.Checked = True
+        main.Close()
+        main = OpenMain()
+        Assert.True(main.rbAVR.Checked)
+        Assert.True(main.chkShowDownloaded.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub FamilySwitchShowsItsListAndCounts()
+        Using f As FileStream = File.Create(Path.Combine(Folder("dsPIC"), "70135G.pdf"))
+            f.SetLength(1572864)
+        End Using
+        main = OpenMain()
+        main.rbdsPIC.Checked = True
+        Assert.Equal({"P30F4011", "P33FJ128GP802"}, Names(main))
+        Assert.Equal({True, False}, Names(main, "Available"))
+        Assert.Equal("2", main.lblTotal.Text)
+        Assert.Equal("1", main.lblDownloaded.Text)
+        Assert.Equal("1.50 MB", main.lblSizeOnDisk.Text)
+    End Sub
+
+    <Fact>
+    Public Sub FilterNarrowsByNameClearsAndKeepsDownloadedOnly()
+        File.WriteAllText(Path.Combine(Folder("AVR"), "doc8161.pdf"), "%PDF-")
+        main = OpenMain()
+        main.rbAVR.Checked = True
+        Dim typed As New KeyPressEventArgs("m"c)
+        Raise(main.txtFilter, "OnKeyPress", typed)
+        Assert.Equal("M"c, typed.KeyChar)
+        main.txtFilter.Text = "MEGA"
+        Assert.Equal({"ATMEGA16", "ATMEGA328P"}, Names(main))
+        main.btnClear.PerformClick()
+        Assert.Equal("", main.txtFilter.Text)
+        Assert.Equal(3, Names(main).Length)
+        main.chkShowDownloaded.Checked = True
+        Assert.Equal({"ATMEGA328P"}, Names(main))
+    End Sub
+
+    <Fact>
+    Public Sub CopyUrlPutsTheSelectedAddressOnTheClipboard()
+        main = OpenMain()
+        main.dgv.ClearSelection()
+        main.dgv.Rows(1).Selected = True
+        main.CopyURLToolStripMenuItem.PerformClick()
+        Assert.Equal("http://127.0.0.1:" & Port & "/39582b.pdf", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheSelectedFilesAndUpdatesGridAndLabels()
+        File.WriteAllText(Path.Combine(Folder("PIC"), "35007b.pdf"), "%PDF-")
+        File.WriteAllText(Path.Combine(Folder("PIC"), "39582b.pdf"), "%PDF-")
+        main = OpenMain()
+        main.dgv.ClearSelection()
+        main.dgv.Rows(0).Selected = True
+        main.dgv.Rows(1).Selected = True
+        Dim said As String = Nothing
+        Answer(Sub(box)
+                   said = box.Text
+                   box.Close()
+               End Sub)
+        main.DeleteToolStripMenuItem.PerformClick()
+        Assert.Equal("Operation complete", said)
+        Assert.Empty(Directory.GetFiles(Folder("PIC")))
+        Assert.Equal({False, False, False}, Names(main, "Available"))
+        Assert.Equal("0", main.lblDownloaded.Text)
+        Assert.Equal("0.00 MB", main.lblSizeOnDisk.Text)
+    End Sub
+
+    <Fact>
+    Public Sub F1OpensAbout()
+        main = OpenMain()
+        Dim shown As String = Nothing
+        Answer(Sub(box)
+                   shown = CType(box, frmAbout).lblVersion.Text
+                   CType(box, frmAbout).btnOK.PerformClick()
+               End Sub)
+        Raise(main, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        Assert.Equal("v" & appVersion, shown)
+    End Sub
+End Class
