@@ -7,7 +7,7 @@ Public Class DownloadTests
     Private main As frmMain
 
     Public Sub New()
-        Reset()
+        Reset(Application.StartupPath)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -104,7 +104,7 @@ Public Class DownloadTests
                                                End Using
                                            End Sub)
         server.Start()
-        File.WriteAllText(Path.Combine(Application.StartupPath, "devices", "ARM.xml"),
+        File.WriteAllText(Path.Combine(Home, "devices", "ARM.xml"),
                           "<FAMILY><MCU Device=""HELD"">http://127.0.0.1:" & heldPort & "/held.pdf</MCU>" &
                           "<MCU Device=""STM32F103C8"">http://127.0.0.1:" & Port & "/stm32f103c8.pdf</MCU></FAMILY>")
         main = OpenMain()

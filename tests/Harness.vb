@@ -1,8 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The tests share the program's folder (Application.StartupPath, the test output folder) and
-''' the stand-in site, so they run one at a time in this collection.
+''' The tests share the program's folders and the stand-in site, so they run one at a time in
+''' this collection.
 ''' </summary>
 <CollectionDefinition("Program folder")>
 Public Class ProgramFolder
@@ -47,21 +47,28 @@ Public Module Harness
     Public Port As Integer
 
     ''' <summary>
+    ''' The program's folder: Application.StartupPath, or the test output folder for the program
+    ''' run as its own process.
+    ''' </summary>
+    Public Home As String
+
+    ''' <summary>
     ''' Empty datasheet folders, no config.bin, and the stand-in catalogs pointed at the site's port.
     ''' </summary>
-    Public Sub Reset()
-        File.Delete(Path.Combine(Application.StartupPath, "config.bin"))
-        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "devices"))
+    Public Sub Reset(ByVal programFolder As String)
+        Home = programFolder
+        File.Delete(Path.Combine(Home, "config.bin"))
+        Directory.CreateDirectory(Path.Combine(Home, "devices"))
         For Each family In {"PIC", "dsPIC", "PIC32", "8051", "AVR", "ARM"}
             If Directory.Exists(Folder(family)) Then Directory.Delete(Folder(family), True)
             Directory.CreateDirectory(Folder(family))
-            File.WriteAllText(Path.Combine(Application.StartupPath, "devices", family & ".xml"),
+            File.WriteAllText(Path.Combine(Home, "devices", family & ".xml"),
                               File.ReadAllText(Path.Combine(Top, "stubs", "devices", family & ".xml")).Replace(":8642/", ":" & Port & "/"))
         Next
     End Sub
 
     Public Function Folder(ByVal family As String) As String
-        Return Path.Combine(Application.StartupPath, "datasheets", family)
+        Return Path.Combine(Home, "datasheets", family)
     End Function
 
     Public Function Served(ByVal name As String) As Byte()

@@ -5,7 +5,7 @@ Public Class MainWindowTests
     Private main As frmMain
 
     Public Sub New()
-        Reset()
+        Reset(Application.StartupPath)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -20,7 +20,7 @@ Public Class MainWindowTests
         Assert.Equal({"Available", "Name", "URL"}, main.dgv.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
         Assert.Equal({"P16F84A", "P16F877A", "P18F4550"}, Names(main))
         Assert.Equal({False, True, False}, Names(main, "Available"))
-        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "config.bin")))
+        Assert.True(File.Exists(Path.Combine(Home, "config.bin")))
         main.rbAVR.Checked = True
         main.chkShowDownloaded.Checked = True
         main.Close()
