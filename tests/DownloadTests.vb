@@ -2,17 +2,7 @@ Imports System.Reflection
 
 <Collection("Program folder")>
 Public Class DownloadTests
-    Implements IDisposable
-
-    Private main As frmMain
-
-    Public Sub New()
-        Reset(Application.StartupPath)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing AndAlso Not main.IsDisposed Then main.Close()
-    End Sub
+    Inherits WindowTest
 
     Private Function DownloadThread() As Threading.Thread
         Return CType(GetType(frmMain).GetField("thd", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), Threading.Thread)

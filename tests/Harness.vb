@@ -41,6 +41,23 @@ Public Class StandInSite
     End Sub
 End Class
 
+''' <summary>
+''' A test of the main window in the test process, which closes the window after the test.
+''' </summary>
+Public MustInherit Class WindowTest
+    Implements IDisposable
+
+    Protected main As frmMain
+
+    Protected Sub New()
+        Reset(Application.StartupPath)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If main IsNot Nothing AndAlso Not main.IsDisposed Then main.Close()
+    End Sub
+End Class
+
 Public Module Harness
 
     Public ReadOnly Top As String = Path.GetFullPath(Path.Combine(Directory.GetCurrentDirectory(), "..", "..", "..", ".."))

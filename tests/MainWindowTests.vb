@@ -1,16 +1,6 @@
 <Collection("Program folder")>
 Public Class MainWindowTests
-    Implements IDisposable
-
-    Private main As frmMain
-
-    Public Sub New()
-        Reset(Application.StartupPath)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If main IsNot Nothing AndAlso Not main.IsDisposed Then main.Close()
-    End Sub
+    Inherits WindowTest
 
     <Fact>
     Public Sub StartLoadsListsMarksFilesAndRestoresSettings()
