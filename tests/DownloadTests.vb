@@ -20,15 +20,13 @@ Public Class DownloadTests
     <Fact>
     Public Sub DownloadFetchesTheSelectedRowsAndMarksThem()
         main = OpenMain()
-        main.dgv.ClearSelection()
-        main.dgv.Rows(0).Selected = True
-        main.dgv.Rows(2).Selected = True
+        SelectRows(0, 2)
         main.DownloadToolStripMenuItem.PerformClick()
         Finish()
         Assert.Equal("Download complete!", main.lblStatus.Text)
         Assert.Equal(Served("35007b.pdf"), File.ReadAllBytes(Path.Combine(Folder("PIC"), "35007b.pdf")))
         Assert.Equal(Served("39632e.pdf"), File.ReadAllBytes(Path.Combine(Folder("PIC"), "39632e.pdf")))
-        Assert.Equal({True, False, True}, Names(main, "Available"))
+        Assert.Equal({True, False, True}, Column(main, "Available"))
         Assert.Equal("2", main.lblDownloaded.Text)
     End Sub
 
@@ -36,8 +34,7 @@ Public Class DownloadTests
     Public Sub OverwriteAnsweredNoKeepsTheFile()
         File.WriteAllText(Path.Combine(Folder("PIC"), "39582b.pdf"), "kept")
         main = OpenMain()
-        main.dgv.ClearSelection()
-        main.dgv.Rows(1).Selected = True
+        SelectRows(1)
         Dim asked As Boolean = False
         Answer(Sub(box)
                    asked = True
@@ -60,15 +57,14 @@ Public Class DownloadTests
         Assert.Equal(Served("doc2466.pdf"), File.ReadAllBytes(Path.Combine(Folder("AVR"), "doc2466.pdf")))
         Assert.Equal("kept", File.ReadAllText(Path.Combine(Folder("AVR"), "doc8161.pdf")))
         Assert.False(File.Exists(Path.Combine(Folder("AVR"), "doc2586.pdf")))
-        Assert.Equal({True, True}, Names(main, "Available"))
+        Assert.Equal({True, True}, Column(main, "Available"))
     End Sub
 
     <Fact>
     Public Sub OpenOfAMissingFileAnsweredYesDownloadsIt()
         main = OpenMain()
         main.rbPIC32.Checked = True
-        main.dgv.ClearSelection()
-        main.dgv.Rows(1).Selected = True
+        SelectRows(1)
         Answer(Sub(box) Click(box, "Yes"))
         main.OpenToolStripMenuItem.PerformClick()
         Finish()

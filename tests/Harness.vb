@@ -56,6 +56,13 @@ Public MustInherit Class WindowTest
     Public Sub Dispose() Implements IDisposable.Dispose
         If main IsNot Nothing AndAlso Not main.IsDisposed Then main.Close()
     End Sub
+
+    Protected Sub SelectRows(ByVal ParamArray rows As Integer())
+        main.dgv.ClearSelection()
+        For Each row As Integer In rows
+            main.dgv.Rows(row).Selected = True
+        Next
+    End Sub
 End Class
 
 Public Module Harness
@@ -103,8 +110,8 @@ Public Module Harness
         Return main
     End Function
 
-    Public Function Names(ByVal main As frmMain, Optional ByVal column As String = "Name") As Object()
-        Return main.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(column).Value).ToArray()
+    Public Function Column(ByVal main As frmMain, ByVal name As String) As Object()
+        Return main.dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(name).Value).ToArray()
     End Function
 
     ''' <summary>

@@ -8,8 +8,8 @@ Public Class MainWindowTests
         main = OpenMain()
         Assert.True(main.rbPIC.Checked)
         Assert.Equal({"Available", "Name", "URL"}, main.dgv.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
-        Assert.Equal({"P16F84A", "P16F877A", "P18F4550"}, Names(main))
-        Assert.Equal({False, True, False}, Names(main, "Available"))
+        Assert.Equal({"P16F84A", "P16F877A", "P18F4550"}, Column(main, "Name"))
+        Assert.Equal({False, True, False}, Column(main, "Available"))
         Assert.True(File.Exists(Path.Combine(Home, "config.bin")))
         main.rbAVR.Checked = True
         main.chkShowDownloaded.Checked = True
@@ -26,8 +26,8 @@ Public Class MainWindowTests
         End Using
         main = OpenMain()
         main.rbdsPIC.Checked = True
-        Assert.Equal({"P30F4011", "P33FJ128GP802"}, Names(main))
-        Assert.Equal({True, False}, Names(main, "Available"))
+        Assert.Equal({"P30F4011", "P33FJ128GP802"}, Column(main, "Name"))
+        Assert.Equal({True, False}, Column(main, "Available"))
         Assert.Equal("2", main.lblTotal.Text)
         Assert.Equal("1", main.lblDownloaded.Text)
         Assert.Equal("1.50 MB", main.lblSizeOnDisk.Text)
@@ -42,19 +42,18 @@ Public Class MainWindowTests
         Raise(main.txtFilter, "OnKeyPress", typed)
         Assert.Equal("M"c, typed.KeyChar)
         main.txtFilter.Text = "MEGA"
-        Assert.Equal({"ATMEGA16", "ATMEGA328P"}, Names(main))
+        Assert.Equal({"ATMEGA16", "ATMEGA328P"}, Column(main, "Name"))
         main.btnClear.PerformClick()
         Assert.Equal("", main.txtFilter.Text)
-        Assert.Equal(3, Names(main).Length)
+        Assert.Equal(3, Column(main, "Name").Length)
         main.chkShowDownloaded.Checked = True
-        Assert.Equal({"ATMEGA328P"}, Names(main))
+        Assert.Equal({"ATMEGA328P"}, Column(main, "Name"))
     End Sub
 
     <Fact>
     Public Sub CopyUrlPutsTheSelectedAddressOnTheClipboard()
         main = OpenMain()
-        main.dgv.ClearSelection()
-        main.dgv.Rows(1).Selected = True
+        SelectRows(1)
         main.CopyURLToolStripMenuItem.PerformClick()
         Assert.Equal("http://127.0.0.1:" & Port & "/39582b.pdf", Clipboard.GetText())
     End Sub
@@ -64,9 +63,7 @@ Public Class MainWindowTests
         File.WriteAllText(Path.Combine(Folder("PIC"), "35007b.pdf"), "%PDF-")
         File.WriteAllText(Path.Combine(Folder("PIC"), "39582b.pdf"), "%PDF-")
         main = OpenMain()
-        main.dgv.ClearSelection()
-        main.dgv.Rows(0).Selected = True
-        main.dgv.Rows(1).Selected = True
+        SelectRows(0, 1)
         Dim said As String = Nothing
         Answer(Sub(box)
                    said = box.Text
@@ -75,7 +72,7 @@ Public Class MainWindowTests
         main.DeleteToolStripMenuItem.PerformClick()
         Assert.Equal("Operation complete", said)
         Assert.Empty(Directory.GetFiles(Folder("PIC")))
-        Assert.Equal({False, False, False}, Names(main, "Available"))
+        Assert.Equal({False, False, False}, Column(main, "Available"))
         Assert.Equal("0", main.lblDownloaded.Text)
         Assert.Equal("0.00 MB", main.lblSizeOnDisk.Text)
     End Sub
