@@ -697,6 +697,7 @@ Public Class frmMain
                     row.Cells("Available").Value = True
                 End If
             Next
+            tbl.AcceptChanges()
             FilesToList(currentFilesList, dsFolder)
             LoadDeviceList(currentDeviceList, currentFilesList, currentXML)
             ' Counts every file in the folder, not only those listed for the family.
@@ -787,6 +788,7 @@ Public Class frmMain
                     row.Cells("Available").Value = False
                 End If
             Next
+            tbl.AcceptChanges()
             FilesToList(currentFilesList, dsFolder)
             LoadDeviceList(currentDeviceList, currentFilesList, currentXML)
             ' With downloaded-only on, the table is rebuilt and refiltered so deleted rows

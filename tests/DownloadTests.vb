@@ -28,6 +28,8 @@ Public Class DownloadTests
         Assert.Equal(Served("39632e.pdf"), File.ReadAllBytes(Path.Combine(Folder("PIC"), "39632e.pdf")))
         Assert.Equal({True, False, True}, Column(main, "Available"))
         Assert.Equal("2", main.lblDownloaded.Text)
+        main.chkShowDownloaded.Checked = True
+        Assert.Equal({"P16F84A", "P18F4550"}, Column(main, "Name"))
     End Sub
 
     <Fact>

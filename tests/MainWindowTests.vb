@@ -75,6 +75,8 @@ Public Class MainWindowTests
         Assert.Equal({False, False, False}, Column(main, "Available"))
         Assert.Equal("0", main.lblDownloaded.Text)
         Assert.Equal("0.00 MB", main.lblSizeOnDisk.Text)
+        main.chkShowDownloaded.Checked = True
+        Assert.Empty(Column(main, "Name"))
     End Sub
 
     <Fact>
