@@ -130,7 +130,10 @@ Public Class frmDownload
             client.DownloadFileAsync(New Uri(Me.URL), Me.dsFolder & "\" & FileNameFromURL(URL))
             StartTimer()
         Catch ex As Exception
-            MsgBox("Error downloading file!" & vbCrLf & "Description: " & ex.Message, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            MsgBox("Error downloading file!" & vbCrLf & "Description: " & ex.Message, MsgBoxStyle.Critical, "Error")
+            ' Nothing was started, so the form closes without asking to cancel.
+            Completed = True
+            CloseMe()
         End Try
 
 

@@ -174,8 +174,8 @@ Public Class frmMain
                     ' A node without a Device attribute throws here. The catch below then leaves
                     ' only the devices read before it.
                     d.Name = n.Attributes.ItemOf("Device").Value
-                    ' InnerXml keeps markup, so an escaped & in the URL is read as &amp;.
-                    d.URL = n.InnerXml
+                    ' InnerText reads an escaped & in the URL (&amp;) as &.
+                    d.URL = n.InnerText
                     ' Both sides are upper-cased file names, which makes the match ignore case.
                     d.Available = lstFiles.Contains(FileNameFromURL(d.URL).ToUpper)
                     lst.Add(d)
@@ -420,9 +420,8 @@ Public Class frmMain
             ' CheckedChanged runs GridFilter only when this value actually changes.
             chkShowDownloaded.Checked = config.ShowDownloadedOnly
         ElseIf args.Length = 2 Then 'Device as argument: search for file and open it
-            ' Every "PIC" is replaced by "P", so PIC16F84 is searched as P16F84. Replace is
-            ' case-sensitive and the upper-casing happens later, so "pic16f84" is not rewritten.
-            If args(1).Contains("PIC") Then args(1) = args(1).Replace("PIC", "P")
+            ' Every "PIC" is replaced by "P", so PIC16F84 (or pic16f84) is searched as P16F84.
+            If args(1).ToUpper.Contains("PIC") Then args(1) = args(1).ToUpper.Replace("PIC", "P")
             ' The main form stays invisible while command-line mode runs.
             Me.Opacity = 0
 
