@@ -596,6 +596,12 @@ Public Class frmMain
     Private Sub DownloadFiles()
         fDownloadInProgressGlobal = True
         Dim dsPath As String
+        ' The batch keeps the family it was started in, even if another family is picked while it
+        ' runs.
+        Dim folder As String = dsFolder
+        Dim files As List(Of String) = currentFilesList
+        Dim devices As List(Of clsDevice) = currentDeviceList
+        Dim xmlPath As String = currentXML
         For i = 0 To lstDownload.Count - 1
             ' The Escape handler clears the global flag, and the loop checks it once per file, so
             ' cancelling drops the rest of the queue.
@@ -606,7 +612,7 @@ Public Class frmMain
                 dsPath = lstDownload(i)
                 SetToolStripLabelText(lblStatus, String.Format("Downloading:  {0} / {1}", i + 1, lstDownload.Count))
                 ' Ask for file overwrite if it already exists 
-                If File.Exists(dsFolder & "\" & FileNameFromURL(dsPath)) Then
+                If File.Exists(folder & "\" & FileNameFromURL(dsPath)) Then
                     ' The message box blocks the download thread until answered; No skips this
                     ' file.
                     Dim res As DialogResult = MsgBox("File already exists. Do you want to overwrite it?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
@@ -617,7 +623,7 @@ Public Class frmMain
                 ' spinning forever.
                 fDownloadInProgress = True
                 Try
-                    client.DownloadFileAsync(New Uri(dsPath), dsFolder & "\" & FileNameFromURL(dsPath))
+                    client.DownloadFileAsync(New Uri(dsPath), folder & "\" & FileNameFromURL(dsPath))
                 Catch ex As Exception
                     ' The start failed and no completion event will come, so the flag is cleared
                     ' here to let the wait loop fall through.
@@ -637,8 +643,8 @@ Public Class frmMain
         lstDownload.Clear()
         SetToolStripLabelText(lblStatus, "Download complete!")
         'Update list if not all files were downloaded
-        FilesToList(currentFilesList, dsFolder)
-        LoadDeviceList(currentDeviceList, currentFilesList, currentXML)
+        FilesToList(files, folder)
+        LoadDeviceList(devices, files, xmlPath)
         ' UpdateGrid marshals itself to the UI thread.
         UpdateGrid()
     End Sub
@@ -649,6 +655,10 @@ Public Class frmMain
     Private Sub DownloadAll()
         fDownloadInProgressGlobal = True
         Dim dsPath As String
+        Dim folder As String = dsFolder
+        Dim files As List(Of String) = currentFilesList
+        Dim devices As List(Of clsDevice) = currentDeviceList
+        Dim xmlPath As String = currentXML
         For i = 0 To lstDownload.Count - 1
             If Not fDownloadInProgressGlobal Then
                 Exit For
@@ -656,7 +666,7 @@ Public Class frmMain
                 currentFileIndex = i
                 dsPath = lstDownload(i)
                 SetToolStripLabelText(lblStatus, String.Format("Downloading:  {0} / {1}", i + 1, lstDownload.Count))
-                If File.Exists(dsFolder & "\" & FileNameFromURL(dsPath)) Then
+                If File.Exists(folder & "\" & FileNameFromURL(dsPath)) Then
                     ' res is fixed at No, so Download All always skips files already on disk
                     ' without asking.
                     Dim res As DialogResult = DialogResult.No
@@ -664,7 +674,7 @@ Public Class frmMain
                 End If
                 fDownloadInProgress = True
                 Try
-                    client.DownloadFileAsync(New Uri(dsPath), dsFolder & "\" & FileNameFromURL(dsPath))
+                    client.DownloadFileAsync(New Uri(dsPath), folder & "\" & FileNameFromURL(dsPath))
                 Catch ex As Exception
                     fDownloadInProgress = False
                     MsgBox("Error downloading file!" & vbNewLine & "Description: " & ex.Message, MsgBoxStyle.Critical, "Error")
@@ -679,8 +689,8 @@ Public Class frmMain
         lstDownload.Clear()
         SetToolStripLabelText(lblStatus, "Download complete!")
         'Update list if not all files were downloaded
-        FilesToList(currentFilesList, dsFolder)
-        LoadDeviceList(currentDeviceList, currentFilesList, currentXML)
+        FilesToList(files, folder)
+        LoadDeviceList(devices, files, xmlPath)
         UpdateGrid()
     End Sub
 

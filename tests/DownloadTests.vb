@@ -73,43 +73,83 @@ Public Class DownloadTests
         Assert.Equal(Served("61156H.pdf"), File.ReadAllBytes(Path.Combine(Folder("PIC32"), "61156H.pdf")))
     End Sub
 
-    <Fact>
-    Public Sub EscapeAbortsTheRunningBatch()
-        ' A listener that sends the start of a file and then holds the download open.
-        Dim held As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        held.Start()
-        Dim heldPort As Integer = CType(held.LocalEndpoint, Net.IPEndPoint).Port
-        Dim sending As Boolean = False
-        Dim release As New Threading.ManualResetEvent(False)
-        Dim server As New Threading.Thread(Sub()
-                                               Using c As Net.Sockets.TcpClient = held.AcceptTcpClient()
-                                                   Dim s As Net.Sockets.NetworkStream = c.GetStream()
-                                                   s.Read(New Byte(4095) {}, 0, 4096)
-                                                   Dim head As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 100000" & vbCrLf & vbCrLf & "%PDF-")
-                                                   s.Write(head, 0, head.Length)
-                                                   sending = True
-                                                   release.WaitOne(30000)
-                                               End Using
-                                           End Sub)
-        server.Start()
-        File.WriteAllText(Path.Combine(Home, "devices", "ARM.xml"),
-                          "<FAMILY><MCU Device=""HELD"">http://127.0.0.1:" & heldPort & "/held.pdf</MCU>" &
-                          "<MCU Device=""STM32F103C8"">http://127.0.0.1:" & Port & "/stm32f103c8.pdf</MCU></FAMILY>")
+    ''' <summary>
+    ''' An ARM catalog of HELD, served by a listener that sends the start of a file and holds the
+    ''' rest until Release, then STM32F103C8 of the stand-in site.
+    ''' </summary>
+    Private Class HeldDownload
+        Private ReadOnly listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Private ReadOnly released As New Threading.ManualResetEvent(False)
+        Public Sending As Boolean
+
+        Public Sub New()
+            listener.Start()
+            File.WriteAllText(Path.Combine(Home, "devices", "ARM.xml"),
+                              "<FAMILY><MCU Device=""HELD"">http://127.0.0.1:" & CType(listener.LocalEndpoint, Net.IPEndPoint).Port & "/held.pdf</MCU>" &
+                              "<MCU Device=""STM32F103C8"">http://127.0.0.1:" & Port & "/stm32f103c8.pdf</MCU></FAMILY>")
+            Dim server As New Threading.Thread(AddressOf Serve)
+            server.Start()
+        End Sub
+
+        Private Sub Serve()
+            Using c As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                listener.Stop()
+                Dim s As Net.Sockets.NetworkStream = c.GetStream()
+                s.Read(New Byte(4095) {}, 0, 4096)
+                Dim head As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 100005" & vbCrLf & vbCrLf & "%PDF-")
+                s.Write(head, 0, head.Length)
+                Sending = True
+                released.WaitOne(30000)
+                Try
+                    s.Write(New Byte(99999) {}, 0, 100000)
+                Catch ex As IO.IOException
+                    ' The program dropped the download.
+                End Try
+            End Using
+        End Sub
+
+        Public Sub Release()
+            released.Set()
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Opens the window on ARM and starts Download All, whose first file is held.
+    ''' </summary>
+    Private Function StartHeldBatch() As HeldDownload
+        Dim held As New HeldDownload()
         main = OpenMain()
         main.rbARM.Checked = True
         main.DownloadAllToolStripMenuItem.PerformClick()
-        WaitFor(Function() sending)
+        WaitFor(Function() held.Sending)
+        Return held
+    End Function
+
+    <Fact>
+    Public Sub EscapeAbortsTheRunningBatch()
+        Dim held As HeldDownload = StartHeldBatch()
         Dim asked As String = Nothing
         Answer(Sub(box)
                    asked = box.Text
                    Click(box, "Yes")
                End Sub)
         Raise(main, "OnKeyDown", New KeyEventArgs(Keys.Escape))
-        release.Set()
-        held.Stop()
+        held.Release()
         Assert.Equal("Abort", asked)
         Assert.Equal("Download aborted", main.lblStatus.Text)
         Finish()
         Assert.False(File.Exists(Path.Combine(Folder("ARM"), "stm32f103c8.pdf")))
+    End Sub
+
+    <Fact>
+    Public Sub ABatchKeepsItsFamilyWhenAnotherIsPicked()
+        Dim held As HeldDownload = StartHeldBatch()
+        main.rbAVR.Checked = True
+        held.Release()
+        Finish()
+        Assert.Equal(Served("stm32f103c8.pdf"), File.ReadAllBytes(Path.Combine(Folder("ARM"), "stm32f103c8.pdf")))
+        Assert.Empty(Directory.GetFiles(Folder("AVR")))
+        main.rbARM.Checked = True
+        Assert.Equal({True, True}, Column(main, "Available"))
     End Sub
 End Class
