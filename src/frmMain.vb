@@ -341,6 +341,13 @@ Public Class frmMain
     ' Save config and exit
     '
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' A running batch is stopped as Escape stops it, so its thread neither keeps the program
+        ' running nor calls into the closed form.
+        If Not thd Is Nothing AndAlso thd.IsAlive Then
+            fDownloadInProgressGlobal = False
+            client.CancelAsync()
+            thd.Abort()
+        End If
         ' args(0) is the executable path, so a length of 1 means no parameters. Settings are saved
         ' only in GUI mode.
         If args.Length = 1 Then

@@ -142,6 +142,16 @@ Public Class DownloadTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheWindowStopsTheBatch()
+        Dim held As HeldDownload = StartHeldBatch()
+        main.Close()
+        ' Well before the held download ends by itself.
+        WaitFor(Function() Not DownloadThread().IsAlive, 10)
+        held.Release()
+        Assert.False(File.Exists(Path.Combine(Folder("ARM"), "stm32f103c8.pdf")))
+    End Sub
+
+    <Fact>
     Public Sub ABatchKeepsItsFamilyWhenAnotherIsPicked()
         Dim held As HeldDownload = StartHeldBatch()
         main.rbAVR.Checked = True
