@@ -333,7 +333,10 @@ Public Class frmMain
 
     Private Sub DownloadCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
         ' WebClient raises this on success, error and cancellation alike, so any outcome releases
-        ' the wait loop in DownloadFiles and DownloadAll.
+        ' the wait loop in DownloadFiles and DownloadAll. A failed download is reported first.
+        If Not e.Error Is Nothing And Not e.Cancelled Then
+            MsgBox("Error downloading file!" & vbNewLine & "Description: " & e.Error.Message, MsgBoxStyle.Critical, "Error")
+        End If
         fDownloadInProgress = False
     End Sub
 

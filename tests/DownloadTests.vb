@@ -162,4 +162,20 @@ Public Class DownloadTests
         main.rbARM.Checked = True
         Assert.Equal({True, True}, Column(main, "Available"))
     End Sub
+
+    <Fact>
+    Public Sub AFailedDownloadIsReported()
+        File.WriteAllText(Path.Combine(Home, "devices", "ARM.xml"), "<FAMILY><MCU Device=""GONE"">http://127.0.0.1:" & Port & "/gone.pdf</MCU></FAMILY>")
+        main = OpenMain()
+        main.rbARM.Checked = True
+        SelectRows(0)
+        Dim shown As String = Nothing
+        Answer(Sub(box)
+                   shown = box.Text
+                   Click(box, "OK")
+               End Sub)
+        main.DownloadToolStripMenuItem.PerformClick()
+        Finish()
+        Assert.Equal("Error", shown)
+    End Sub
 End Class
