@@ -57,25 +57,24 @@ Module Module1
 
     Function DirSize(ByVal path As String)
 
-        Dim DirInfo As System.IO.FileInfo
+        Dim fileInfo As System.IO.FileInfo
         Dim aFiles() As String
-        Dim Tamanho As Long
+        Dim totalSize As Long
         Dim stFile As String
-        Dim intFile As Integer
 
 
         ' Counts only files directly in the folder, not subfolders. A missing folder throws to the
         ' caller.
         aFiles = Directory.GetFiles(path)
-        Tamanho = 0
+        totalSize = 0
 
 
         For Each stFile In aFiles
-            DirInfo = New System.IO.FileInfo(stFile)
-            Tamanho = Tamanho + DirInfo.Length
+            fileInfo = New System.IO.FileInfo(stFile)
+            totalSize = totalSize + fileInfo.Length
         Next
 
-        Return Tamanho
+        Return totalSize
 
 
     End Function
