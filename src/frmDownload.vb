@@ -94,8 +94,8 @@ Public Class frmDownload
 
 
         If Completed = False Then
-            Dim i As MsgBoxResult = (MsgBox("Are you sure you want to cancel the download?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Cancel download"))
-            If i = MsgBoxResult.No Then
+            Dim answer As MsgBoxResult = MsgBox("Are you sure you want to cancel the download?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Cancel download")
+            If answer = MsgBoxResult.No Then
                 e.Cancel = True
                 Return
             Else
@@ -118,8 +118,6 @@ Public Class frmDownload
 
         thd = New Thread(AddressOf DownloadFile)
         thd.Start()
-
-        Return
 
     End Sub
 
@@ -159,7 +157,7 @@ Public Class frmDownload
             End If
 
         Catch ex As Exception
-            Debug.Print(ex.Message, ex.Message)
+            Debug.Print(ex.Message)
         End Try
 
     End Sub
