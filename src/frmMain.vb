@@ -677,10 +677,8 @@ Public Class frmMain
                 dsPath = lstDownload(i)
                 SetToolStripLabelText(lblStatus, String.Format("Downloading:  {0} / {1}", i + 1, lstDownload.Count))
                 If File.Exists(folder & "\" & FileNameFromURL(dsPath)) Then
-                    ' res is fixed at No, so Download All always skips files already on disk
-                    ' without asking.
-                    Dim res As DialogResult = DialogResult.No
-                    If res = Windows.Forms.DialogResult.No Then Continue For
+                    ' Download All always skips files already on disk without asking.
+                    Continue For
                 End If
                 fDownloadInProgress = True
                 Try
